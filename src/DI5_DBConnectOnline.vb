@@ -217,7 +217,7 @@ Public Class DI5_DBConnectOnline
         End Get
         Set(ByVal value As String)
             _CmbOnlineText = value
-            lstOnlineDB.Clear()
+            lstOnlineDB.Items.Clear()
             If Not IsNothing(cmbOnlineDB.FindString(_CmbOnlineText)) Then
                 cmbOnlineDB.Text = _CmbOnlineText
             End If
@@ -225,7 +225,8 @@ Public Class DI5_DBConnectOnline
     End Property
     Public Property lstOnlineText() As String
         Get
-            Return lstOnlineDB.SelectedItems.ToString()
+            If lstOnlineDB.SelectedItems.Count = 0 Then Return String.Empty
+            Return lstOnlineDB.SelectedItems(0).Text
         End Get
         Set(ByVal value As String)
             Dim SelectedIndex As Integer
