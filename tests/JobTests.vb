@@ -133,6 +133,8 @@ Public Class JobTests
                                 End Sub)
                      Host.Raise(h.Find(Of PictureBox)("picNew"), "OnClick")
                      Assert.Empty(h.Shown)
+                     h.Control.RTL = False
+                     Assert.False(CType(h.Find(Of Panel)("RtlPanel1"), RTLPanel).Mirrored)
                  End Sub)
     End Sub
 
