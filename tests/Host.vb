@@ -84,6 +84,16 @@ Public Class Host
         settings.Save()
     End Sub
 
+    ''' <summary>Fills the dialog's fields for the test server; the type is chosen first, as choosing it clears them.</summary>
+    Public Sub FillDialog(ByVal dialog As Form, ByVal name As String, Optional ByVal pwd As String = Nothing)
+        Find(Of TextBox)("txtConnectionName", dialog).Text = name
+        Find(Of TextBox)("txtServerName", dialog).Text = Host.Server
+        Find(Of TextBox)("txtPort", dialog).Text = Host.Port
+        Find(Of TextBox)("txtDBName", dialog).Text = Host.Database
+        Find(Of TextBox)("txtUserName", dialog).Text = Host.User
+        Find(Of TextBox)("txtPassword", dialog).Text = If(pwd, Host.Password)
+    End Sub
+
     Public Function Pref(ByVal section As String, ByVal key As String, Optional ByVal fileName As String = "Pref.xml") As String
         Return New DI5_IniFileReader(Path.Combine(Folder, fileName)).GetIniValue(section, key)
     End Function

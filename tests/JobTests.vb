@@ -73,7 +73,7 @@ Public Class JobTests
                                     Assert.Equal("New Connection", dialog.Text)
                                     h.Find(Of ComboBox)("cmbServerType", dialog).SelectedIndex = 2
                                     Assert.True(h.Find(Of TextBox)("txtPort", dialog).Visible)
-                                    FillDialog(h, dialog, "Local")
+                                    h.FillDialog(dialog, "Local")
                                     h.Find(Of Button)("btnTest", dialog).PerformClick()
                                     h.Find(Of Button)("btnSave", dialog).PerformClick()
                                 End Sub)
@@ -86,16 +86,6 @@ Public Class JobTests
                      Assert.Equal("Local", h.Control.GetComboOnline.GetItemText(h.Control.GetComboOnline.Items(0)))
                      Assert.Equal(-1, h.Control.GetComboOnline.SelectedIndex)
                  End Sub)
-    End Sub
-
-    ''' <summary>Fills the dialog's fields for the test server; the type is chosen first, as choosing it clears them.</summary>
-    Friend Shared Sub FillDialog(ByVal h As Host, ByVal dialog As Form, ByVal name As String, Optional ByVal pwd As String = Nothing)
-        h.Find(Of TextBox)("txtConnectionName", dialog).Text = name
-        h.Find(Of TextBox)("txtServerName", dialog).Text = Host.Server
-        h.Find(Of TextBox)("txtPort", dialog).Text = Host.Port
-        h.Find(Of TextBox)("txtDBName", dialog).Text = Host.Database
-        h.Find(Of TextBox)("txtUserName", dialog).Text = Host.User
-        h.Find(Of TextBox)("txtPassword", dialog).Text = If(pwd, Host.Password)
     End Sub
 
     <Fact>

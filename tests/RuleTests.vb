@@ -38,14 +38,14 @@ Public Class RuleTests
                      h.Start()
                      h.OnDialog(Sub(dialog)
                                     h.Find(Of ComboBox)("cmbServerType", dialog).SelectedIndex = 2
-                                    JobTests.FillDialog(h, dialog, "LOCAL")
+                                    h.FillDialog(dialog, "LOCAL")
                                     h.Find(Of Button)("btnSave", dialog).PerformClick()
                                     Assert.True(dialog.Visible)
-                                    JobTests.FillDialog(h, dialog, "Second", "wrong")
+                                    h.FillDialog(dialog, "Second", "wrong")
                                     h.Find(Of Button)("btnSave", dialog).PerformClick()
                                     Assert.True(dialog.Visible)
                                     Assert.Null(h.Pref("onlinedb", "db2.connection_name"))
-                                    JobTests.FillDialog(h, dialog, "Second")
+                                    h.FillDialog(dialog, "Second")
                                     h.Find(Of Button)("btnSave", dialog).PerformClick()
                                 End Sub)
                      Host.Raise(h.Find(Of PictureBox)("picNew"), "OnClick")
@@ -65,14 +65,14 @@ Public Class RuleTests
                                     Dim types As ComboBox = h.Find(Of ComboBox)("cmbServerType", dialog)
                                     Dim test As Button = h.Find(Of Button)("btnTest", dialog)
                                     types.SelectedIndex = 1
-                                    JobTests.FillDialog(h, dialog, "Oracle")
+                                    h.FillDialog(dialog, "Oracle")
                                     h.Find(Of TextBox)("txtPort", dialog).Text = ""
                                     test.PerformClick()
                                     types.SelectedIndex = 2
-                                    JobTests.FillDialog(h, dialog, "MySQL")
+                                    h.FillDialog(dialog, "MySQL")
                                     h.Find(Of TextBox)("txtPort", dialog).Text = ""
                                     test.PerformClick()
-                                    JobTests.FillDialog(h, dialog, "MySQL")
+                                    h.FillDialog(dialog, "MySQL")
                                     h.Find(Of TextBox)("txtUserName", dialog).Text = " "
                                     test.PerformClick()
                                     h.Find(Of Button)("btnCancel", dialog).PerformClick()
