@@ -193,6 +193,8 @@ Public Class SelectDBOnline1 : Inherits RTLForm
                 txtConnectionName.SelectAll()
                 Exit Sub
             End If
+            ' Counts as failed unless the test below runs and connects.
+            mbConnectionFailed = True
             mbSaving = True
             btnTest_Click(Nothing, Nothing)
             mbSaving = False

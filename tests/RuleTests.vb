@@ -32,13 +32,17 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub SaveRefusesADuplicateNameAndAFailedTestThenAddsTheNext()
+    Public Sub SaveRefusesADuplicateNameAnEmptyFieldAndAFailedTestThenAddsTheNext()
         Host.Run(Sub(h)
                      h.AddConnection("Local")
                      h.Start()
                      h.OnDialog(Sub(dialog)
                                     h.Find(Of ComboBox)("cmbServerType", dialog).SelectedIndex = 2
                                     h.FillDialog(dialog, "LOCAL")
+                                    h.Find(Of Button)("btnSave", dialog).PerformClick()
+                                    Assert.True(dialog.Visible)
+                                    h.FillDialog(dialog, "Second")
+                                    h.Find(Of TextBox)("txtDBName", dialog).Text = ""
                                     h.Find(Of Button)("btnSave", dialog).PerformClick()
                                     Assert.True(dialog.Visible)
                                     h.FillDialog(dialog, "Second", "wrong")
@@ -49,7 +53,7 @@ Public Class RuleTests
                                     h.Find(Of Button)("btnSave", dialog).PerformClick()
                                 End Sub)
                      Host.Raise(h.Find(Of PictureBox)("picNew"), "OnClick")
-                     Assert.Equal({"The connection failed."}, h.Shown)
+                     Assert.Equal({"Please fill in every field.", "The connection failed."}, h.Shown)
                      Assert.Equal("Local", h.Pref("onlinedb", "db1.connection_name"))
                      Assert.Equal("Second", h.Pref("onlinedb", "db2.connection_name"))
                      Assert.Equal("World Data||WLD{}Census 2020||CEN", h.Pref("onlinedataset", "db2"))
