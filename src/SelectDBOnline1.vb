@@ -161,10 +161,12 @@ Public Class SelectDBOnline1 : Inherits RTLForm
         Try
             If ValidateFields() = True Then
                 Me.Cursor = Cursors.WaitCursor
-                If IsNothing(ConnectDB(GetDBType(), txtServerName.Text, txtDBName.Text, txtUserName.Text, txtPassword.Text, txtPort.Text)) Then
+                Dim db As Object = ConnectDB(GetDBType(), txtServerName.Text, txtDBName.Text, txtUserName.Text, txtPassword.Text, txtPort.Text)
+                If IsNothing(db) Then
                     MessageBox.Show(GetLanguageString(xmlLngFile, "MSG_7"), GetLanguageString(xmlLngFile, "Online"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     mbConnectionFailed = True
                 Else
+                    db.Dispose()
                     If Not mbSaving Then
                         MessageBox.Show(GetLanguageString(xmlLngFile, "MSG_8"), GetLanguageString(xmlLngFile, "Online"))
                     End If

@@ -176,9 +176,6 @@ Public Class Utility
         Catch ex As Exception
             Return Nothing
         Finally
-            If db IsNot Nothing Then
-                db.Dispose()
-            End If
             db = Nothing
         End Try
     End Function

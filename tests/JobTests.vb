@@ -1,5 +1,6 @@
 ' One short test a job of shared/JOBS.md, through the control as the example host joins it.
 Imports System.IO
+Imports System.Reflection
 Imports DI5_DBConnectOnline
 
 Public Class JobTests
@@ -196,7 +197,10 @@ Public Class JobTests
 
     <Fact>
     Public Sub TestsAConnectionFromCode()
-        Assert.NotNull(Utility.ConnectDB(3, Host.Server, Host.Database, Host.User, Host.Password, Host.Port))
+        Dim db As Object = Utility.ConnectDB(3, Host.Server, Host.Database, Host.User, Host.Password, Host.Port)
+        ' The caller gets the connection open, to use and then dispose.
+        Assert.Equal(ConnectionState.Open, CType(db.GetType().GetField("Connection", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(db).State, ConnectionState))
+        db.Dispose()
         Assert.Null(Utility.ConnectDB(0, Host.Server, Host.Database, Host.User, Host.Password))
         Assert.Null(Utility.ConnectDB(2, Host.Server, Host.Database, Host.User, Host.Password))
     End Sub
