@@ -66,9 +66,9 @@ Public Class Utility
             While enm.MoveNext
                 strKeyData = enm.Current
                 If (strKeyData.ToLower.Contains(".connection_name")) Then
-                    ' The ID is the single character after "db", e.g. "db3.connection_name" gives
-                    ' "3".
-                    dtConnectionString.Rows.Add(New Object() {strKeyData.Substring(2, 1), INIObj.GetIniValue("onlinedb", strKeyData)})
+                    ' The ID is the number between "db" and the dot, e.g. "db12.connection_name"
+                    ' gives "12".
+                    dtConnectionString.Rows.Add(New Object() {strKeyData.Substring(2, strKeyData.IndexOf(".") - 2), INIObj.GetIniValue("onlinedb", strKeyData)})
                 End If
             End While
         Catch ex As Exception

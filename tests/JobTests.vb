@@ -22,10 +22,14 @@ Public Class JobTests
     <Fact>
     Public Sub ChoosingAConnectionListsItsDatabases()
         Host.Run(Sub(h)
-                     h.AddConnection("Local")
+                     ' The tenth connection has the ID 10 and its own settings, not those of db1.
+                     h.AddConnection("Old", pwd:="wrong")
+                     For i As Integer = 2 To 10
+                         h.AddConnection("Local" & i)
+                     Next
                      h.Start()
-                     h.Control.GetComboOnline.SelectedIndex = 0
-                     Assert.Equal({"CmbOnline_SelectedIndexChanged 1"}, h.Events)
+                     h.Control.GetComboOnline.SelectedIndex = 9
+                     Assert.Equal({"CmbOnline_SelectedIndexChanged 10"}, h.Events)
                      Assert.Equal(DatabaseNames, h.Texts(h.Find(Of ListView)("lstOnlineDB")))
                      Assert.Equal(2, h.Control.AvailabledDatabasesDataView.Count)
                  End Sub)
