@@ -139,8 +139,8 @@ Public Class DI5_DBConnectOnline
     End Sub
     Private Sub picDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picDelete.Click
         Try
-            ' When items exist but none is selected, nothing happens.
-            If cmbOnlineDB.Items.Count > 0 AndAlso cmbOnlineDB.SelectedIndex = -1 Then
+            ' When there are no items, or none is selected, nothing happens.
+            If cmbOnlineDB.Items.Count = 0 OrElse cmbOnlineDB.SelectedIndex = -1 Then
             Else
                 ' The default button is No, so pressing Enter does not delete the connection.
                 If MessageBox.Show(Utility.GetLanguageString(Utility.xmlLngFile, DI5_DBConnectOnline.ConformToDelete), Utility.GetLanguageString(Utility.xmlLngFile, "Online"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then

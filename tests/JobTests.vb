@@ -106,6 +106,9 @@ Public Class JobTests
                      Assert.Null(h.Pref("onlinedataset", "db1"))
                      Assert.Equal(0, h.Control.GetComboOnline.Items.Count)
                      Assert.Empty(h.Texts(h.Find(Of ListView)("lstOnlineDB")))
+                     ' With no connection left there is nothing to delete or to ask about.
+                     Host.Raise(h.Find(Of PictureBox)("picDelete"), "OnClick")
+                     Assert.Single(h.Shown)
                  End Sub)
     End Sub
 
