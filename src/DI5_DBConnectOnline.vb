@@ -6,9 +6,8 @@ Imports System.Xml
 Public Class DI5_DBConnectOnline
 #Region " Member Variables "
     ''' <summary>
-    ''' Set only while ApplicationPath rebinds the combo, so the SelectedIndexChanged fired by the
-    ''' new DataSource neither notifies the host nor loads databases; BindOnlineCombo clears it
-    ''' again.
+    ''' Set while the combo is rebound, so the SelectedIndexChanged fired by the new DataSource
+    ''' neither notifies the host nor loads databases; BindOnlineCombo clears it again.
     ''' </summary>
     Private DoNotPopulateList As Boolean = False
 
@@ -299,14 +298,16 @@ Public Class DI5_DBConnectOnline
         Try
             cmbOnlineDB.DisplayMember = "DisplayText"
             cmbOnlineDB.ValueMember = "ID"
-            ' Assigning DataSource raises SelectedIndexChanged, so the index is reset to -1
-            ' afterwards and the flag is cleared only after that reset.
+            ' Assigning DataSource raises SelectedIndexChanged, so the flag is set first, the index
+            ' is reset to -1 afterwards and the flag is cleared only after that reset.
+            DoNotPopulateList = True
             cmbOnlineDB.DataSource = Utility.GetConnectionStringDataTable()
             cmbOnlineDB.SelectedIndex = -1
             DoNotPopulateList = False
             lstOnlineDB.Items.Clear()
         Catch ex As Exception
             cmbOnlineDB.SelectedIndex = -1
+            DoNotPopulateList = False
         End Try
     End Sub
     ''' <summary>

@@ -90,6 +90,7 @@ Public Class JobTests
                      Assert.Equal("World Data||WLD{}Census 2020||CEN", h.Pref("onlinedataset", "db1"))
                      Assert.Equal("Local", h.Control.GetComboOnline.GetItemText(h.Control.GetComboOnline.Items(0)))
                      Assert.Equal(-1, h.Control.GetComboOnline.SelectedIndex)
+                     Assert.DoesNotContain(h.Events, Function(line) line.StartsWith("CmbOnline"))
                  End Sub)
     End Sub
 
