@@ -98,7 +98,7 @@ Public Class DI5_DBConnectOnline
         Try
             _Item.text = DBText
             _Item.tag = DBTag
-            If IsNothing(lstOnlineDB.FindItemWithText(DBTag + DBText)) Then
+            If lstOnlineDB.Items.Count = 0 OrElse IsNothing(lstOnlineDB.FindItemWithText(DBText, False, 0, False)) Then
                 lstOnlineDB.Items.Add(_Item)
             End If
             _Item = Nothing
@@ -115,6 +115,7 @@ Public Class DI5_DBConnectOnline
         Dim objSelectDBDX As New SelectDBOnline1
         Try
             objSelectDBDX.ShowDialog()
+            objSelectDBDX.Dispose()
             ' The dialog is modal, so the combo is rebound after it closes and the selection is
             ' left empty.
             Me.SuspendLayout()
@@ -217,7 +218,7 @@ Public Class DI5_DBConnectOnline
         Set(ByVal value As String)
             _CmbOnlineText = value
             lstOnlineDB.Items.Clear()
-            If Not IsNothing(cmbOnlineDB.FindString(_CmbOnlineText)) Then
+            If cmbOnlineDB.FindString(_CmbOnlineText) <> -1 Then
                 cmbOnlineDB.Text = _CmbOnlineText
             End If
         End Set

@@ -137,7 +137,7 @@ Public Class SelectDBOnline1 : Inherits RTLForm
             MessageBox.Show(GetLanguageString(xmlLngFile, "MSG_12"), GetLanguageString(xmlLngFile, "Online"), MessageBoxButtons.OK, MessageBoxIcon.Information)
             txtUserName.Focus()
             bReturn = False
-        ElseIf cmbServerType.SelectedIndex = 2 AndAlso txtPort.Text.Trim.Length = 0 Then
+        ElseIf (cmbServerType.SelectedIndex = 2 OrElse (ShowSqlServerOnly AndAlso cmbServerType.SelectedIndex = 1)) AndAlso txtPort.Text.Trim.Length = 0 Then
             MessageBox.Show(GetLanguageString(xmlLngFile, "MSG_12"), GetLanguageString(xmlLngFile, "Online"), MessageBoxButtons.OK, MessageBoxIcon.Information)
             txtPort.Focus()
             bReturn = False
