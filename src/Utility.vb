@@ -1,8 +1,6 @@
 #Region "Imports"
 Imports DI5_INIFile
-Imports System.IO
 Imports System.Xml
-Imports System.Runtime.InteropServices
 #End Region
 
 Public Class Utility
@@ -80,9 +78,7 @@ Public Class Utility
     End Function
 
     Public Shared Function GetDBNamesDataView(ByVal ID As Integer) As DataView
-        Dim strOnlineDBMessage As String = String.Empty
         xmlLngFile = GetLanguageFile(LanguageFileWithPath)
-        strOnlineDBMessage = GetLanguageString(xmlLngFile, "ONLINE") & " " & GetLanguageString(xmlLngFile, "DATABASE")
         Try
             Dim INIObj As New DI5_IniFileReader(AppliationPath & "\" & PREF_FILENAME)
             ' For data type 3 the port is appended to the data source as "server:port", matching
@@ -95,10 +91,10 @@ Public Class Utility
     End Function
 
     Public Shared Sub DeleteOnlineDatabase(ByVal sDBIndex As String)
-        Dim INIObj As New DI5_IniFileReader(AppliationPath & "\" & PREF_FILENAME)
+        Dim INIObj As DI5_IniFileReader
         Dim strKeyData As String = ""
         Dim strsDBName As String = String.Empty
-        Dim iIndexForONLINEDS As String = String.Empty
+        Dim strOnlineDataset As String = String.Empty
         Dim strOnlineDBMessage As String = String.Empty
         xmlLngFile = GetLanguageFile(LanguageFileWithPath)
         strOnlineDBMessage = GetLanguageString(xmlLngFile, "Online") & " " & GetLanguageString(xmlLngFile, "Database")
@@ -106,11 +102,11 @@ Public Class Utility
         Try
             INIObj = New DI5_IniFileReader(AppliationPath & "\" & PREF_FILENAME)
             strsDBName = INIObj.GetIniValue("database", "selecteddbname")
-            iIndexForONLINEDS = INIObj.GetIniValue("onlinedataset", "db" & sDBIndex)
+            strOnlineDataset = INIObj.GetIniValue("onlinedataset", "db" & sDBIndex)
             ' A connection whose dataset entry contains the currently selected database name is
             ' not deleted; the file is left untouched.
-            If iIndexForONLINEDS <> "" AndAlso strsDBName <> "" Then
-                If iIndexForONLINEDS.Contains(strsDBName) Then
+            If strOnlineDataset <> "" AndAlso strsDBName <> "" Then
+                If strOnlineDataset.Contains(strsDBName) Then
                     MessageBox.Show(GetLanguageString(xmlLngFile, "Msg_32"), strOnlineDBMessage, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
@@ -122,7 +118,7 @@ Public Class Utility
             INIObj.SetIniValue("onlinedb", "db" & sDBIndex & ".uid", Nothing)
             INIObj.SetIniValue("onlinedb", "db" & sDBIndex & ".pwd", Nothing)
             INIObj.SetIniValue("onlinedb", "db" & sDBIndex & ".port", Nothing)
-            INIObj.SetIniValue("onlinedataset", "db" & sDBIndex.ToString, Nothing)
+            INIObj.SetIniValue("onlinedataset", "db" & sDBIndex, Nothing)
 
             Dim i As Integer = 0
             Dim j As Integer = 0
@@ -154,7 +150,7 @@ Public Class Utility
     End Sub
 
     Public Shared Function ConnectDB(ByVal iSelDBType As Integer, ByVal sServer As String, ByVal sDBName As String, ByVal sUID As String, ByVal sPWD As String, Optional ByVal sPort As String = "") As Object
-        Dim db As DI5_DB.DataBase
+        Dim db As DI5_DB.DataBase = Nothing
         Try
             ' 0 and 4 both mean SQL Server, 2 Oracle and 3 MySQL with "server:port"; any other
             ' code returns Nothing.
@@ -168,15 +164,9 @@ Public Class Utility
                 Case 4
                     db = New DI5_DB.DataBase(DI5_DB.DBServerType.SqlServer, sDBName, sPWD, sServer, sUID)
             End Select
-            If db Is Nothing Then
-                Return Nothing
-            Else
-                Return db
-            End If
+            Return db
         Catch ex As Exception
             Return Nothing
-        Finally
-            db = Nothing
         End Try
     End Function
 
