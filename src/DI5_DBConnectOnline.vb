@@ -14,7 +14,7 @@ Public Class DI5_DBConnectOnline
 #End Region
 #Region "Private Constants "
     Private Const DA_prefFile As String = "Da.xml"
-    Private Const ConformToDelete As String = "MSG_2"
+    Private Const ConfirmToDelete As String = "MSG_2"
     Private Const DX_prefFile As String = "DX_pref.xml"
 #End Region
 #Region "Events "
@@ -93,15 +93,13 @@ Public Class DI5_DBConnectOnline
         End Try
     End Sub
     Private Sub InsertIntoListView(ByVal DBText As String, ByVal DBTag As String)
-        ' Declared as Object, so Text and Tag below are resolved late-bound.
-        Dim _Item As Object = New ListViewItem
+        Dim _Item As New ListViewItem
         Try
-            _Item.text = DBText
-            _Item.tag = DBTag
+            _Item.Text = DBText
+            _Item.Tag = DBTag
             If lstOnlineDB.Items.Count = 0 OrElse IsNothing(lstOnlineDB.FindItemWithText(DBText, False, 0, False)) Then
                 lstOnlineDB.Items.Add(_Item)
             End If
-            _Item = Nothing
         Catch ex As Exception
             DIException.throwException(ex)
         End Try
@@ -143,7 +141,7 @@ Public Class DI5_DBConnectOnline
             If cmbOnlineDB.Items.Count = 0 OrElse cmbOnlineDB.SelectedIndex = -1 Then
             Else
                 ' The default button is No, so pressing Enter does not delete the connection.
-                If MessageBox.Show(Utility.GetLanguageString(Utility.xmlLngFile, DI5_DBConnectOnline.ConformToDelete), Utility.GetLanguageString(Utility.xmlLngFile, "Online"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+                If MessageBox.Show(Utility.GetLanguageString(Utility.xmlLngFile, DI5_DBConnectOnline.ConfirmToDelete), Utility.GetLanguageString(Utility.xmlLngFile, "Online"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                     Utility.DeleteOnlineDatabase(cmbOnlineDB.SelectedValue.ToString())
                     lstOnlineDB.Items.Clear()
                     BindOnlineCombo()
@@ -171,9 +169,8 @@ Public Class DI5_DBConnectOnline
             If Value = True Then
                 RtlPanel1.Mirrored = True
                 UserIDPasswordPanel.Mirrored = True
-                ' CInt(True) is -1 in Visual Basic, so Math.Abs gives 1, which is RightToLeft.Yes.
-                cmbOnlineDB.RightToLeft = Math.Abs(CInt(Value))
-                lstOnlineDB.RightToLeft = Math.Abs(CInt(Value))
+                cmbOnlineDB.RightToLeft = RightToLeft.Yes
+                lstOnlineDB.RightToLeft = RightToLeft.Yes
             Else
                 RtlPanel1.Mirrored = False
                 UserIDPasswordPanel.Mirrored = False
@@ -274,7 +271,7 @@ Public Class DI5_DBConnectOnline
     End Property
     Public ReadOnly Property GetComboOnline() As ComboBox
         Get
-            Return Me.cmbOnlineDB()
+            Return Me.cmbOnlineDB
         End Get
     End Property
     Public Property ControlVisible() As Boolean
@@ -375,7 +372,7 @@ Public Class DI5_DBConnectOnline
         End Try
     End Sub
     Public Sub lstOnlineDB_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstOnlineDB.DoubleClick
-        Dim sDBText As Object
+        Dim sDBText As String
         Dim sDBTag As String
         Try
             sDBText = lstOnlineDB.SelectedItems(0).Text
