@@ -18,10 +18,7 @@ Public Class RTLForm
     Declare Auto Function GetWindowLong Lib "User32.dll" Alias "GetWindowLongA" (ByVal hWnd As IntPtr, ByVal index As Integer) As Int32
     Declare Auto Function SetWindowLong Lib "User32.dll" Alias "SetWindowLongA" (ByVal hWnd As IntPtr, ByVal index As Integer, ByVal ExStyle As Integer) As Int32
 
-    ''' <summary>
-    ''' Holds a Boolean through a RightToLeft-typed field, so Mirrored converts on each get and set.
-    ''' </summary>
-    Private _RTL As RightToLeft
+    Private _RTL As Boolean = False
 
     ' Make sure the form we create does not inherit the layout
     ' from the parent.
@@ -48,8 +45,7 @@ Public Class RTLForm
     ''' </summary>
     Protected Overrides ReadOnly Property CreateParams() As CreateParams
         Get
-            Dim cp As New CreateParams
-            cp = MyBase.CreateParams
+            Dim cp As CreateParams = MyBase.CreateParams
             If Me.Mirrored = True Then
                 ' An MDI child's parent is the MDI client window, which is mirrored directly
                 ' through its handle so the child is laid out right-to-left inside it.
@@ -109,8 +105,7 @@ Public Class RTLPanel
 
     Protected Overrides ReadOnly Property CreateParams() As CreateParams
         Get
-            Dim cp As New CreateParams
-            cp = MyBase.CreateParams
+            Dim cp As CreateParams = MyBase.CreateParams
             ' Mirrors only at run time, with the same flags as RTLForm.
             If Me.Mirrored = True And Me.DesignMode = False Then
                 cp.ExStyle = cp.ExStyle Or WS_EX_LAYOUTRTL Or WS_EX_NOINHERITLAYOUT
