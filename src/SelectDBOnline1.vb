@@ -25,7 +25,6 @@ Public Class SelectDBOnline1 : Inherits RTLForm
         txtPort.RightToLeft = iRtl
         txtServerName.RightToLeft = iRtl
         txtUserName.RightToLeft = iRtl
-        txtPassword.RightToLeft = iRtl
 
         lblConnectionName.RightToLeft = iRtl
         lblDBName.RightToLeft = iRtl
@@ -41,7 +40,6 @@ Public Class SelectDBOnline1 : Inherits RTLForm
         objToolTip.SetToolTip(btnCancel, GetLanguageString(xmlLngFile, "CANCEL"))
         objToolTip.SetToolTip(btnSave, GetLanguageString(xmlLngFile, "SAVE"))
         objToolTip.SetToolTip(btnTest, GetLanguageString(xmlLngFile, "TEST"))
-        objToolTip = Nothing
         ' Frm Online Assignvalues
         Me.Text = GetLanguageString(xmlLngFile, "NEWCONNECTION")
         lblNew.Text = GetLanguageString(xmlLngFile, "CONNECTIONDETAILS")
@@ -211,7 +209,7 @@ Public Class SelectDBOnline1 : Inherits RTLForm
             Else
                 iDBIndex = 1
             End If
-            objXml.SetIniValue("onlinedb", "db" & iDBIndex.ToString & ".connection_name", txtConnectionName.Text.ToString)
+            objXml.SetIniValue("onlinedb", "db" & iDBIndex.ToString & ".connection_name", txtConnectionName.Text)
             objXml.SetIniValue("onlinedb", "db" & iDBIndex.ToString & ".data_type", iDBType.ToString)
             objXml.SetIniValue("onlinedb", "db" & iDBIndex.ToString & ".data_source", txtServerName.Text)
             objXml.SetIniValue("onlinedb", "db" & iDBIndex.ToString & ".name", txtDBName.Text)
@@ -230,7 +228,7 @@ Public Class SelectDBOnline1 : Inherits RTLForm
             If Not IsNothing(dv) Then
                 'Create a delimeted string and save it
                 Dim sDataSet As String = ""
-                If Not IsNothing(dv) AndAlso dv.Count > 0 Then
+                If dv.Count > 0 Then
                     Dim i As Integer
                     For i = 0 To dv.Count - 1
                         If sDataSet = "" Then
